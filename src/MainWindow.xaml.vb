@@ -108,14 +108,14 @@ Class MainWindow
     Private Sub createShortcut(profilePath As String, profileDescription As String)
 
         Dim WshShell As New IWshRuntimeLibrary.WshShell
-        Dim object1 As String
+        Dim shortcutPath As String
         Dim MyShortcut As IWshRuntimeLibrary.IWshShortcut
 
         ' Invalid filename characters become spaces, e.g. "A: B" gives "A  B.lnk". Profiles
         ' sharing a GameName map to the same file.
-        object1 = destinationPath & "\" & RemoveIllegalFileNameChars(profileDescription, " ") & ".lnk"
+        shortcutPath = destinationPath & "\" & RemoveIllegalFileNameChars(profileDescription, " ") & ".lnk"
 
-        MyShortcut = CType(WshShell.CreateShortcut(object1), IWshRuntimeLibrary.IWshShortcut)
+        MyShortcut = CType(WshShell.CreateShortcut(shortcutPath), IWshRuntimeLibrary.IWshShortcut)
 
         MyShortcut.TargetPath = appPath
         ' The profile path is quoted so that paths containing spaces stay one argument.
