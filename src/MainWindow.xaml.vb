@@ -62,10 +62,10 @@ Class MainWindow
             Return
         End If
 
-        readIniFile()
+        readProfiles()
     End Sub
 
-    Private Sub readIniFile()
+    Private Sub readProfiles()
         ' Profiles must sit beside the launcher, e.g. C:\TP\TeknoParrotUI.exe gives
         ' C:\TP\UserProfiles.
         profilesPath = System.IO.Path.GetDirectoryName(appPath) & "\UserProfiles"
@@ -75,16 +75,16 @@ Class MainWindow
             Return
         End If
 
-        Dim foundIni = IO.Directory.GetFiles(profilesPath, "*.xml", IO.SearchOption.TopDirectoryOnly)
+        Dim profileFiles = IO.Directory.GetFiles(profilesPath, "*.xml", IO.SearchOption.TopDirectoryOnly)
 
-        If foundIni.Length = 0 Then
+        If profileFiles.Length = 0 Then
             MessageBox.Show("No profiles found in 'UserProfiles' folder (" & profilesPath & ")" & Environment.NewLine & Environment.NewLine & "Please run and config TeknoParrotUI first!", "Attention", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Return
         End If
 
         Dim i As Integer
 
-        For Each xmlFile In foundIni
+        For Each xmlFile In profileFiles
             Try
                 ' The same document is reused for every file, and each Load replaces the previous
                 ' content.
