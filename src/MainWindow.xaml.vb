@@ -105,7 +105,7 @@ Class MainWindow
         MessageBox.Show(i.ToString & " shortcuts created!", "Information", MessageBoxButton.OK, MessageBoxImage.Information)
     End Sub
 
-    Private Sub createShortcut(profilePath As String, profileDescription As String)
+    Private Sub createShortcut(profilePath As String, gameName As String)
 
         Dim WshShell As New IWshRuntimeLibrary.WshShell
         Dim shortcutPath As String
@@ -113,7 +113,7 @@ Class MainWindow
 
         ' Invalid filename characters become spaces, e.g. "A: B" gives "A  B.lnk". Profiles
         ' sharing a GameName map to the same file.
-        shortcutPath = destinationPath & "\" & RemoveIllegalFileNameChars(profileDescription, " ") & ".lnk"
+        shortcutPath = destinationPath & "\" & RemoveIllegalFileNameChars(gameName, " ") & ".lnk"
 
         MyShortcut = CType(WshShell.CreateShortcut(shortcutPath), IWshRuntimeLibrary.IWshShortcut)
 
